@@ -24,12 +24,16 @@ Module Pomocnik
         Return dane
     End Function
 
-    ''' <summary>Runs the test on a new UI thread with a fresh data file and the main window shown; closes every window after.</summary>
+    ''' <summary>
+    ''' Runs the test on a new UI thread with a fresh data file, the log in the temp folder and the
+    ''' main window shown; closes every window after.
+    ''' </summary>
     Sub Na_Oknie_Glownym(test As Action(Of Form1))
         Dim blad As Exception = Nothing
         Dim watek As New Thread(Sub()
                                     Try
                                         Nowa_Baza()
+                                        JK_Bibliotekax_4.Rejestr_Zapisz("Ścieżka do plików LOG", IO.Path.GetTempPath, False)
                                         Dim forma = Global.JK_Import_RO6.My.MyProject.Forms.Form1
                                         forma.Show()
                                         Application.DoEvents()
@@ -50,7 +54,7 @@ Module Pomocnik
 
     ''' <summary>
     ''' Clicks the button; each modal window that it opens is handed, in turn, to the next action
-    ''' whose name or title fits. Fails when a window is not seen within 20 s, closing it then.
+    ''' whose name or title fits. Fails when a window is not seen, or not closed, within 20 s.
     ''' </summary>
     Sub Kliknij(przycisk As Button, ParamArray okna As (Nazwa As String, Akcja As Action(Of Form))())
         Dim kolejka As New Queue(Of (Nazwa As String, Akcja As Action(Of Form)))(okna)
@@ -73,8 +77,9 @@ Module Pomocnik
                                        start = Date.Now
                                        zegar.Start()
                                    ElseIf (Date.Now - start).TotalSeconds > 20 Then
-                                       bledy.Add("Nie pojawiło się okno: " & If(kolejka.Count > 0, kolejka.Dequeue.Nazwa, "(żadne)"))
-                                       otwarte.ForEach(Sub(f) f.Close())
+                                       Dim modalne = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso f.Modal).ToList
+                                       bledy.Add(If(kolejka.Count > 0, "Nie pojawiło się okno: " & kolejka.Dequeue.Nazwa, "Nie zamknęło się okno: " & String.Join(", ", modalne.Select(Function(f) f.Text))))
+                                       modalne.ForEach(Sub(f) f.Close())
                                        start = Date.Now
                                    End If
                                End Sub
