@@ -10,9 +10,11 @@ Public Module Module_JK_Funkcje
         If Not _koduj Then Throw New NotSupportedException("JK_Kr: this stand-in only encodes.")
         Dim bajty = Text.Encoding.UTF8.GetBytes(_tekst)
         Dim klucz = Text.Encoding.UTF8.GetBytes(_klucz)
-        For i = 0 To bajty.Length - 1
-            If klucz.Length > 0 Then bajty(i) = bajty(i) Xor klucz(i Mod klucz.Length)
-        Next
+        If klucz.Length > 0 Then
+            For i = 0 To bajty.Length - 1
+                bajty(i) = bajty(i) Xor klucz(i Mod klucz.Length)
+            Next
+        End If
         Return Convert.ToBase64String(bajty)
     End Function
 

@@ -22,7 +22,7 @@ Namespace Global.System.Data.OleDb
 
         Private ReadOnly _plik As String
         Private ReadOnly _naglowki As Boolean
-        Friend Arkusze As DataSet
+        Private _arkusze As DataSet
 
         Public Sub New(connectionString As String)
             _plik = Regex.Match(connectionString, "Data Source\s*=\s*([^;]*)", RegexOptions.IgnoreCase).Groups(1).Value.Trim
@@ -50,12 +50,18 @@ Namespace Global.System.Data.OleDb
                     End While
                 Loop While czytnik.NextResult()
             End Using
-            Arkusze = dane
+            _arkusze = dane
         End Sub
 
         Public Sub Close()
-            Arkusze = Nothing
+            _arkusze = Nothing
         End Sub
+
+        ''' <summary>The sheets that Open read; throws when the connection is not open.</summary>
+        Friend Function Arkusze() As DataSet
+            If _arkusze Is Nothing Then Throw New InvalidOperationException("The connection is not open.")
+            Return _arkusze
+        End Function
 
         Protected Overrides Sub Dispose(disposing As Boolean)
             Close()
@@ -65,7 +71,6 @@ Namespace Global.System.Data.OleDb
         ''' <summary>Tables only: one row per sheet, its TABLE_NAME "Name$".</summary>
         Public Function GetOleDbSchemaTable(schema As Guid, restrictions As Object()) As DataTable
             If schema <> OleDbSchemaGuid.Tables Then Throw New NotSupportedException("Only OleDbSchemaGuid.Tables.")
-            If Arkusze Is Nothing Then Throw New InvalidOperationException("The connection is not open.")
             Dim lista As New DataTable
             lista.Columns.Add("TABLE_NAME")
             lista.Columns.Add("TABLE_TYPE")
@@ -100,8 +105,8 @@ Namespace Global.System.Data.OleDb
 
         Public Function Fill(dataTable As DataTable) As Integer
             Dim nazwa = Regex.Match(_polecenie.Sql, "^\s*SELECT\s+\*\s+FROM\s+\[([^\]]+)\]\s*$", RegexOptions.IgnoreCase).Groups(1).Value
-            If _polecenie.Polaczenie.Arkusze Is Nothing Then Throw New InvalidOperationException("The connection is not open.")
-            Dim arkusz = If(nazwa = "", Nothing, _polecenie.Polaczenie.Arkusze.Tables(nazwa))
+            Dim arkusze = _polecenie.Polaczenie.Arkusze()
+            Dim arkusz = If(nazwa = "", Nothing, arkusze.Tables(nazwa))
             If arkusz Is Nothing Then Throw New ArgumentException("Unsupported query or unknown sheet: " & _polecenie.Sql)
             dataTable.Merge(arkusz)
             Return arkusz.Rows.Count
