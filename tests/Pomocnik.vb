@@ -44,6 +44,7 @@ Module Pomocnik
                                         For Each f In Application.OpenForms.Cast(Of Form).ToList
                                             f.Dispose()
                                         Next
+                                        Application.DoEvents()
                                     End Try
                                 End Sub)
         watek.SetApartmentState(ApartmentState.STA)
