@@ -65,7 +65,7 @@ Public Class Form1
             Call GenerujDokumenty.Generuj_Dokumenty()
 
         Catch ex As Exception
-            Dim zmienna = 0
+            JK_Komunikat(_Tlo.żółta, _Ikona.Błąd, "Błąd", ex.Message, "", _Button_Ikona.OK, "", _Button_Ikona.Brak, True, -1, DialogResult.OK, -1, "", _Button_Ikona.Brak, Nothing)
         End Try
 
         ' Disabled after every run, so a second import needs the sheet to be read again.

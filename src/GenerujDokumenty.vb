@@ -44,8 +44,9 @@ Module GenerujDokumenty
             JK_OPT_Sesja.Save()
 
         Catch ex As Exception
-            ' A failed Save is only reported, and the caller goes on as if it had been saved.
-            _Bledy_Obsluga_Komunikatow_Catch("Błąd!", ex, CType(1, _Tlo), CType(20, _Ikona))
+            ' A failed Save goes to Generuj_Dokumenty, which reports it, sets the error flag and
+            ' stops the import.
+            Throw
         End Try
         LOG_Zapisz_do_LOGu("Zapisano do bazy.", "", "Ścieżka do plików LOG")
     End Sub
@@ -203,8 +204,9 @@ Module GenerujDokumenty
                             Form_Status_Dodaj_Opis("Dodano pozycje - " + Element.TowarKod + "  ilość: " + CStr(Element.Ilosc) + "  cena: " + CStr(Element.CenaT), False, "", False, False)
                             Form1.TSL_Status.Text = "Dodano pozycje - " + Element.TowarKod + "  ilość: " + CStr(Element.Ilosc) + "  cena: " + CStr(Element.CenaT)
                         Catch ex As Exception
-                            ' A failing line is only reported, and the loop goes on with the next
-                            ' row.
+                            ' A failing line is reported and sets the error flag, and the loop
+                            ' goes on with the next row.
+                            GenerujDokumenty_BLAD = True
                             _Bledy_Obsluga_Komunikatow_Catch("Błąd!", ex, CType(1, _Tlo), CType(20, _Ikona))
                         End Try
                     Else

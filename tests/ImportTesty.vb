@@ -63,4 +63,20 @@ Public Class ImportTesty
                          End Sub)
     End Sub
 
+    <Fact>
+    Sub Import_z_nieudanym_zapisem_nie_pokazuje_zapisanego_dokumentu()
+        Na_Oknie_Glownym(Sub(f)
+                             ' The data file becomes a folder while the company is picked, so Save fails.
+                             Dim plik = Environment.GetEnvironmentVariable("OPTIMA_BAZA")
+                             Dim status = Importuj(f, "Zamowienia$", Sub(k)
+                                                                        IO.File.Delete(plik)
+                                                                        IO.Directory.CreateDirectory(plik)
+                                                                        k.Close()
+                                                                    End Sub)
+                             IO.Directory.Delete(plik)
+                             Assert.Contains("Błąd!", status)
+                             Assert.DoesNotContain("Zapisano dokument", status)
+                         End Sub)
+    End Sub
+
 End Class
