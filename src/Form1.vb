@@ -105,6 +105,7 @@ Public Class Form1
                     ' "order" column depends on this.
                     connectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + OpenFileDialog1.FileName + ";Extended Properties='Excel 12.0;HDR=YES';"
 
+                    If IsNothing(excelConnection) = False Then excelConnection.Close()
                     excelConnection = New OleDbConnection(connectionString)
                     excelConnection.Open()
 
@@ -166,10 +167,6 @@ Public Class Form1
             excelAdapter1.Dispose()
             excelCommand1.Dispose()
 
-            ' The connection is released here, which is why the read button is disabled below.
-            excelConnection.Close()
-            excelConnection.Dispose()
-
             _wczytane_dane = New ArrayList
 
 
@@ -192,6 +189,10 @@ Public Class Form1
                     _wczytane_dane.Add(_dane)
                 End If
             Next
+
+            ' The connection is released here, which is why the read button is disabled below.
+            excelConnection.Close()
+            excelConnection.Dispose()
 
             Button_Zapisz.Enabled = True
 
