@@ -1,6 +1,6 @@
 Imports JK_Import_RO6
 
-''' <summary>Job 4: the import into Optima (the stand-in's data file), in the demo version.</summary>
+''' <summary>The import into Optima (the stand-in's data file), in the demo version.</summary>
 Public Class ImportTesty
 
     ''' <summary>Reads the sheet of zamowienia.xlsx and runs the import, Form6 handled by `kontrahent`; returns the status window's text.</summary>

@@ -1,7 +1,7 @@
 Imports JK_Bibliotekax_4
 Imports JK_Import_RO6
 
-''' <summary>Jobs 5 and 6: the mapping dialogs of "inne" and "xls".</summary>
+''' <summary>The mapping dialogs of "inne" and "xls".</summary>
 Public Class MapowanieTesty
 
     Private Const JM = "Mapowanie JM <PCE^SZT#L^LITR#L.^LITR>"

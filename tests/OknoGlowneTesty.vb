@@ -1,6 +1,6 @@
 Imports JK_Import_RO6
 
-''' <summary>Jobs 2 and 3: open a workbook, read a sheet.</summary>
+''' <summary>Opening a workbook and reading a sheet.</summary>
 Public Class OknoGlowneTesty
 
     <Fact>

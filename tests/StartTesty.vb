@@ -1,4 +1,4 @@
-''' <summary>Job 1: the program started as a user starts it, in a process of its own.</summary>
+''' <summary>The program started as a user starts it, in a process of its own.</summary>
 Public Class StartTesty
 
     Private Shared Function Uruchom(baza As String, dom As String) As Process
