@@ -34,8 +34,8 @@ Partial Class Form1
         Me.ComboBox_Arkusz = New System.Windows.Forms.ComboBox()
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
-        Me.Button1 = New System.Windows.Forms.Button()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.Button_MapowanieJM_FPL = New System.Windows.Forms.Button()
+        Me.Button_MapowanieKolumn = New System.Windows.Forms.Button()
         Me.GroupBox2.SuspendLayout()
         Me.GroupBox3.SuspendLayout()
         Me.GroupBox_XLS.SuspendLayout()
@@ -158,31 +158,31 @@ Partial Class Form1
         '
         Me.OpenFileDialog1.FileName = "OpenFileDialog1"
         '
-        'Button1
+        'Button_MapowanieJM_FPL
         '
-        Me.Button1.Location = New System.Drawing.Point(217, 27)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(75, 23)
-        Me.Button1.TabIndex = 130
-        Me.Button1.Text = "inne"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.Button_MapowanieJM_FPL.Location = New System.Drawing.Point(217, 27)
+        Me.Button_MapowanieJM_FPL.Name = "Button_MapowanieJM_FPL"
+        Me.Button_MapowanieJM_FPL.Size = New System.Drawing.Size(75, 23)
+        Me.Button_MapowanieJM_FPL.TabIndex = 130
+        Me.Button_MapowanieJM_FPL.Text = "inne"
+        Me.Button_MapowanieJM_FPL.UseVisualStyleBackColor = True
         '
-        'Button2
+        'Button_MapowanieKolumn
         '
-        Me.Button2.Location = New System.Drawing.Point(36, 26)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(75, 23)
-        Me.Button2.TabIndex = 131
-        Me.Button2.Text = "xls"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.Button_MapowanieKolumn.Location = New System.Drawing.Point(36, 26)
+        Me.Button_MapowanieKolumn.Name = "Button_MapowanieKolumn"
+        Me.Button_MapowanieKolumn.Size = New System.Drawing.Size(75, 23)
+        Me.Button_MapowanieKolumn.TabIndex = 131
+        Me.Button_MapowanieKolumn.Text = "xls"
+        Me.Button_MapowanieKolumn.UseVisualStyleBackColor = True
         '
         'Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(342, 427)
-        Me.Controls.Add(Me.Button2)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.Button_MapowanieKolumn)
+        Me.Controls.Add(Me.Button_MapowanieJM_FPL)
         Me.Controls.Add(Me.GroupBox3)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
@@ -190,8 +190,8 @@ Partial Class Form1
         Me.Name = "Form1"
         Me.Text = "SOLLAZO Import RO6"
         Me.Controls.SetChildIndex(Me.GroupBox3, 0)
-        Me.Controls.SetChildIndex(Me.Button1, 0)
-        Me.Controls.SetChildIndex(Me.Button2, 0)
+        Me.Controls.SetChildIndex(Me.Button_MapowanieJM_FPL, 0)
+        Me.Controls.SetChildIndex(Me.Button_MapowanieKolumn, 0)
         Me.GroupBox2.ResumeLayout(False)
         Me.GroupBox3.ResumeLayout(False)
         Me.GroupBox_XLS.ResumeLayout(False)
@@ -208,7 +208,7 @@ Partial Class Form1
     Friend WithEvents GroupBox_XLS As System.Windows.Forms.GroupBox
     Friend WithEvents ComboBox_Arkusz As System.Windows.Forms.ComboBox
     Public WithEvents Button_WczytajArkusz As System.Windows.Forms.Button
-    Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button_MapowanieJM_FPL As System.Windows.Forms.Button
+    Friend WithEvents Button_MapowanieKolumn As System.Windows.Forms.Button
 
 End Class

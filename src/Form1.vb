@@ -210,7 +210,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button_MapowanieJM_FPL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_MapowanieJM_FPL.Click
 
         Dim _mapa_JM(-1) As String
 
@@ -268,7 +268,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub Button_MapowanieKolumn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_MapowanieKolumn.Click
 
         Dim _colls() As String
 

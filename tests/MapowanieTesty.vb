@@ -43,7 +43,7 @@ Public Class MapowanieTesty
         Usun_Z_Rejestru(JM, FP)
         Na_Oknie_Glownym(Sub(f)
                              Dim po_pierwszym As Object = Nothing
-                             Kliknij(f.Button1,
+                             Kliknij(f.Button_MapowanieJM_FPL,
                                      (Tytul_JM, Sub(d)
                                                     Assert.Equal({"Nowa jakaś JM^"}, Wiersze(d))
                                                     Assert.Equal({"SZT", "LITR", "KG"}, Cele(d))
@@ -71,7 +71,7 @@ Public Class MapowanieTesty
         Usun_Z_Rejestru(FP)
         Rejestr_Zapisz(JM, "PCE^SZT#L^LITR#L.^LITR", False)
         Na_Oknie_Glownym(Sub(f)
-                             Kliknij(f.Button1,
+                             Kliknij(f.Button_MapowanieJM_FPL,
                                      (Tytul_JM, Sub(d)
                                                     Assert.Equal({"PCE^SZT", "L^LITR", "L.^LITR"}, Wiersze(d))
                                                     Przycisk(d, "Button_Anuluj")
@@ -86,7 +86,7 @@ Public Class MapowanieTesty
     Sub Xls_mapuje_kolumny_najpierw_bez_celow_potem_z_kolumnami_aplikacji()
         Na_Oknie_Glownym(Sub(f)
                              Dim tytul = "Ustalenie mapowania kolumn arkusza."
-                             Kliknij(f.Button2,
+                             Kliknij(f.Button_MapowanieKolumn,
                                      (tytul, Sub(d)
                                                  Assert.Empty(Cele(d))
                                                  Przycisk(d, "Button_OK")
