@@ -72,13 +72,13 @@ Module GenerujDokumenty
                 Kontrahenci = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci", Nothing)
 
 
-                Dim Form6_ As Form6 = New Form6
+                Dim Wybor_Kontrahenta As Form_WyborKontrahenta = New Form_WyborKontrahenta
 
                 ID_KONTRAHENTA_DEFAULT = 1
 
-                If Form6_.ShowDialog = DialogResult.OK Then
-                    Form_Status_Dodaj_Opis("#N   Wybrany podmiot: " + Form6_.Wybrane_Nazwa, False, "", False, False)
-                    Kontrahent = Kontrahenci.Item("Knt_KntID = " + Form6_.Wybrane_ID + " ")
+                If Wybor_Kontrahenta.ShowDialog = DialogResult.OK Then
+                    Form_Status_Dodaj_Opis("#N   Wybrany podmiot: " + Wybor_Kontrahenta.Wybrane_Nazwa, False, "", False, False)
+                    Kontrahent = Kontrahenci.Item("Knt_KntID = " + Wybor_Kontrahenta.Wybrane_ID + " ")
                     ID_KONTRAHENTA_DEFAULT = Kontrahent.ID
                 Else
                     Form_Status_Dodaj_Opis("#P   Wybrany podmiot: !NIEOKREŚLONY!", False, "", False, False)
@@ -148,8 +148,8 @@ Module GenerujDokumenty
 
                         Faktura.NumerObcy = poprzedni_dokument_N_obcy
                         Faktura.DataWys = wiersze_tabeli_z_pliku_szczegoly(8)
-                        ' Podmiot is the company picked in Form6. The recipient comes from column
-                        ' 5 by code, with apostrophes doubled for the filter.
+                        ' Podmiot is the company picked in Form_WyborKontrahenta. The recipient comes
+                        ' from column 5 by code, with apostrophes doubled for the filter.
                         Faktura.Podmiot = Kontrahenci.Item("Knt_KntID = " & ID_KONTRAHENTA_DEFAULT & " ")
 
                         'TUTAJ SZUKAM KONTRAHENTA !!!!

@@ -3,12 +3,12 @@ Imports JK_Import_RO6
 ''' <summary>The import into Optima (the stand-in's data file), in the demo version.</summary>
 Public Class ImportTesty
 
-    ''' <summary>Reads the sheet of zamowienia.xlsx and runs the import, Form6 handled by `kontrahent`; returns the status window's text.</summary>
+    ''' <summary>Reads the sheet of zamowienia.xlsx and runs the import, Form_WyborKontrahenta handled by `kontrahent`; returns the status window's text.</summary>
     Private Shared Function Importuj(f As Form1, arkusz As String, kontrahent As Action(Of Form)) As String
         Otworz(f, "zamowienia.xlsx")
         f.ComboBox_Arkusz.SelectedIndex = f.ComboBox_Arkusz.FindStringExact(arkusz)
         Kliknij(f.Button_WczytajArkusz)
-        Kliknij(f.Button_Zapisz, ("Form6", kontrahent))
+        Kliknij(f.Button_Zapisz, ("Form_WyborKontrahenta", kontrahent))
         Return Kontrolka(Of RichTextBox)(Application.OpenForms("Form_Status"), "RTB_Opis").Text
     End Function
 

@@ -1,6 +1,6 @@
 Imports JK_Bibliotekax_4
 
-Public Class Form6
+Public Class Form_WyborKontrahenta
 
     Private _load As Boolean = True
     ''' <summary>
@@ -9,7 +9,7 @@ Public Class Form6
     Public Wybrane_ID As String = "-1"
     Public Wybrane_Nazwa As String = ""
 
-    Private Sub Form6_Load(sender As System.Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form_WyborKontrahenta_Load(sender As System.Object, e As EventArgs) Handles MyBase.Load
 
         SS_Dolny.Visible = False
         SS_Gorny.Visible = True

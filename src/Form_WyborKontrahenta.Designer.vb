@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class Form6
+Partial Class Form_WyborKontrahenta
     Inherits JK_Bibliotekax_4.Form_Pusta
 
     'Form overrides dispose to clean up the component list.
@@ -25,7 +25,7 @@ Partial Class Form6
         Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle4 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form6))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form_WyborKontrahenta))
         Me.DGV_DOK = New System.Windows.Forms.DataGridView()
         Me.DGV_ID = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.DGV_Kod = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -118,7 +118,7 @@ Partial Class Form6
         Me.Button_OK.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
         Me.Button_OK.UseVisualStyleBackColor = True
         '
-        'Form6
+        'Form_WyborKontrahenta
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -127,7 +127,7 @@ Partial Class Form6
         Me.Controls.Add(Me.Button_OK)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MinimumSize = New System.Drawing.Size(843, 414)
-        Me.Name = "Form6"
+        Me.Name = "Form_WyborKontrahenta"
         Me.Text = "Lista dokumentów ZD"
         Me.Controls.SetChildIndex(Me.Button_OK, 0)
         Me.Controls.SetChildIndex(Me.DGV_DOK, 0)
