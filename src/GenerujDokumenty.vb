@@ -25,8 +25,8 @@ Imports CDNHlmn
 
 
 Module GenerujDokumenty
-    Dim Faktury As CDNHlmn.DokumentyHaMag
-    Dim Faktura As CDNHlmn.IDokumentHaMag
+    Dim Dokumenty As CDNHlmn.DokumentyHaMag
+    Dim Dokument As CDNHlmn.IDokumentHaMag
     Dim Kontrahenci As CDNBase.ICollection
     Dim Kontrahent As CDNHeal.IKontrahent
     Dim Towary As CDNTwrb1.Towary
@@ -87,7 +87,7 @@ Module GenerujDokumenty
                     ID_KONTRAHENTA_DEFAULT = Kontrahent.ID
                 End If
                 ' Clearing the session here keeps the first row from saving the session used for
-                ' the company lookup. It also stops it reading NumerPelny while Faktura is still
+                ' the company lookup. It also stops it reading NumerPelny while Dokument is still
                 ' Nothing.
                 JK_OPT_Sesja = Nothing
 
@@ -111,7 +111,7 @@ Module GenerujDokumenty
                         If IsNothing(JK_OPT_Sesja) = False Then
                             Form_Status_Dodaj_Opis("Zapisuję dokument do bazy...", False, "", False, False)
                             Zapis_Sesji()
-                            Form_Status_Dodaj_Opis("#NZapisano dokument " + Faktura.NumerPelny, False, "", False, False)
+                            Form_Status_Dodaj_Opis("#NZapisano dokument " + Dokument.NumerPelny, False, "", False, False)
                         End If
 
                         If _Czy_Wersja_Demo = True Then
@@ -134,34 +134,34 @@ Module GenerujDokumenty
                         ' document. Kontrahenci is recreated because it belongs to the session.
                         JK_OPT_Sesja = JK_OPT_Login.CreateSession
                         Kontrahenci = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci", Nothing)
-                        Faktury = JK_OPT_Sesja.CreateObject("CDN.DokumentyHaMag", Nothing)
+                        Dokumenty = JK_OPT_Sesja.CreateObject("CDN.DokumentyHaMag", Nothing)
 
-                        Faktura = Faktury.AddNew()
+                        Dokument = Dokumenty.AddNew()
 
 
                         Form_Status_Dodaj_Opis("Zakładam dokument... ", False, "", False, False)
 
-                        Faktura.Rodzaj = 308000
-                        Faktura.TypDokumentu = 308
+                        Dokument.Rodzaj = 308000
+                        Dokument.TypDokumentu = 308
                         ' The document is saved as buffered, not confirmed.
-                        Faktura.Bufor = 1
+                        Dokument.Bufor = 1
 
-                        Faktura.NumerObcy = poprzedni_dokument_N_obcy
-                        Faktura.DataWys = wiersze_tabeli_z_pliku_szczegoly(8)
+                        Dokument.NumerObcy = poprzedni_dokument_N_obcy
+                        Dokument.DataWys = wiersze_tabeli_z_pliku_szczegoly(8)
                         ' Podmiot is the company picked in Form_WyborKontrahenta. The recipient comes
                         ' from column 5 by code, with apostrophes doubled for the filter.
-                        Faktura.Podmiot = Kontrahenci.Item("Knt_KntID = " & ID_KONTRAHENTA_DEFAULT & " ")
+                        Dokument.Podmiot = Kontrahenci.Item("Knt_KntID = " & ID_KONTRAHENTA_DEFAULT & " ")
 
                         'TUTAJ SZUKAM KONTRAHENTA !!!!
 
 
-                        Faktura.Odbiorca = Kontrahenci.Item("Knt_Kod = '" & Replace(CStr(wiersze_tabeli_z_pliku_szczegoly(5)), "'", "''") & "'")
+                        Dokument.Odbiorca = Kontrahenci.Item("Knt_Kod = '" & Replace(CStr(wiersze_tabeli_z_pliku_szczegoly(5)), "'", "''") & "'")
 
-                        Form_Status_Dodaj_Opis("#N   Wybrany odbiorca: [" + Faktura.Odbiorca.Akronim + "] " + Faktura.Odbiorca.Nazwa1, False, "", False, False)
+                        Form_Status_Dodaj_Opis("#N   Wybrany odbiorca: [" + Dokument.Odbiorca.Akronim + "] " + Dokument.Odbiorca.Nazwa1, False, "", False, False)
 
                         ' The loaded file name is appended to the notes, with a line break only if
                         ' notes already exist.
-                        Faktura.Uwagi = Faktura.Uwagi & IIf(Faktura.Uwagi.Trim <> "", vbCrLf, "") & Form1.Label_WczytanyPlik.Text
+                        Dokument.Uwagi = Dokument.Uwagi & IIf(Dokument.Uwagi.Trim <> "", vbCrLf, "") & Form1.Label_WczytanyPlik.Text
 
                     End If
 
@@ -192,7 +192,7 @@ Module GenerujDokumenty
                             Dim Element As CDNHlmn.IElementHaMag
                             Dim Elementy As CDNBase.ICollection
 
-                            Elementy = Faktura.Elementy
+                            Elementy = Dokument.Elementy
                             Element = Elementy.AddNew()
 
                             ' Dots become commas so the string converts under a comma-decimal
@@ -219,7 +219,7 @@ Module GenerujDokumenty
                 If IsNothing(JK_OPT_Sesja) = False Then
                     Form_Status_Dodaj_Opis("Zapisuję dokument do bazy...", False, "", False, False)
                     Zapis_Sesji()
-                    Form_Status_Dodaj_Opis("#NZapisano dokument " + Faktura.NumerPelny, False, "", False, False)
+                    Form_Status_Dodaj_Opis("#NZapisano dokument " + Dokument.NumerPelny, False, "", False, False)
                 End If
 
             End If
