@@ -54,7 +54,7 @@ Module GenerujDokumenty
     Public Sub Generuj_Dokumenty()
         GenerujDokumenty_BLAD = False
 
-        Dim wiersze_tabeli_z_pliku As Integer = _wczytane_dane.Count
+        Dim wiersze_tabeli_z_pliku As Integer
         Dim wiersze_tabeli_z_pliku_szczegoly As ArrayList
         Dim numer_wiersza_z_pliku As Integer = 0
 
@@ -66,15 +66,13 @@ Module GenerujDokumenty
             If JK_CDN_Logowanie_OPT("KB;HA", Nothing, New CDNBase.Application, JK_OPT_Login, False, Nothing, False) = True Then
 
                 'ID kontrahenta domyślny = 1 (firma własna) 
-                Dim ID_KONTRAHENTA_DEFAULT As Integer = 0
+                Dim ID_KONTRAHENTA_DEFAULT As Integer = 1
 
                 JK_OPT_Sesja = JK_OPT_Login.CreateSession
                 Kontrahenci = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci", Nothing)
 
 
                 Dim Wybor_Kontrahenta As Form_WyborKontrahenta = New Form_WyborKontrahenta
-
-                ID_KONTRAHENTA_DEFAULT = 1
 
                 If Wybor_Kontrahenta.ShowDialog = DialogResult.OK Then
                     Form_Status_Dodaj_Opis("#N   Wybrany podmiot: " + Wybor_Kontrahenta.Wybrane_Nazwa, False, "", False, False)
@@ -164,8 +162,6 @@ Module GenerujDokumenty
                         Dokument.Uwagi = Dokument.Uwagi & IIf(Dokument.Uwagi.Trim <> "", vbCrLf, "") & Form1.Label_WczytanyPlik.Text
 
                     End If
-
-                    produkt_kod = ""
 
                     ' CR, LF and tab are stripped so stray whitespace from the file does not break
                     ' the EAN match.
