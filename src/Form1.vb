@@ -115,7 +115,7 @@ Public Class Form1
                     JK_Komunikat(_Tlo.żółta, _Ikona.Błąd, "Błąd", ex.Message, "", _Button_Ikona.OK, "", _Button_Ikona.Brak, True, -1, DialogResult.OK, -1, "", _Button_Ikona.Brak, Nothing)
                 End Try
 
-                Dim lista_arkuszy As New DataTable
+                Dim lista_arkuszy As DataTable
                 ' Lists the workbook's sheets. OLE DB names them with a trailing "$", and that
                 ' name is used as the table name in the query.
                 lista_arkuszy = excelConnection.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
@@ -212,7 +212,7 @@ Public Class Form1
 
     Private Sub Button_MapowanieJM_FPL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_MapowanieJM_FPL.Click
 
-        Dim _mapa_JM(-1) As String
+        Dim _mapa_JM() As String
 
         ' The key name shows the stored format: pairs are separated by "#" and each source and
         ' target by "^". For example, "PCE^SZT#L^LITR" splits into {"PCE^SZT", "L^LITR"}.
@@ -221,8 +221,7 @@ Public Class Form1
             _mapa_JM = _mapowanie_JM.Split("#"c)
         Else
             ' Used when no mapping has been saved yet, giving a single placeholder entry.
-            Dim _listaJM = New String() {"Nowa jakaś JM^xxx"}
-            _mapa_JM = _listaJM
+            _mapa_JM = New String() {"Nowa jakaś JM^xxx"}
         End If
 
         Dim _lista_JM As DataTable = Tabela_Select("Gru_Nazwa", "CDN.Grupy", "(Gru_Typ = 32) ", "", False, 0)
@@ -235,10 +234,7 @@ Public Class Form1
         End If
 
 
-        Dim _mapa_FP(-1) As String
-
-        Dim _do_mapowania = New String() {"Wiadro złota^xxx"}
-        _mapa_FP = _do_mapowania
+        Dim _mapa_FP = New String() {"Wiadro złota^xxx"}
 
 
         ' Only active payment forms (FPl_NieAktywny = 0) are offered as targets.
@@ -255,11 +251,11 @@ Public Class Form1
         End If
 
         ' The second payment-form dialog starts from an empty list of mapped entries.
-        _mapa_JM = New String() {}
+        _mapa_FP = New String() {}
         _lista_FP = Tabela_Select("FPl_Nazwa", "CDN.FormyPlatnosci", "FPl_NieAktywny = 0 ", "", False, 0)
 
         'Pokazywanie okienka i mapowanie FP
-        _mapowanie_FP = JK_Form_Mapowanie_Module.JK_Form_Mapowanie_ShowDialog(JK_Form_Mapowanie_Module.JK_Form_Mapowanie_Format.WYBIERZ_MAPOWANE_I_Z_LISTY_ZNAJDZ_W_TABELI, JK_Form_Mapowanie_Module.JK_Form_Mapowanie_Format_Inne.Wyją, "Ustalenie mapowania form płatności (FPL).", _mapa_JM,
+        _mapowanie_FP = JK_Form_Mapowanie_Module.JK_Form_Mapowanie_ShowDialog(JK_Form_Mapowanie_Module.JK_Form_Mapowanie_Format.WYBIERZ_MAPOWANE_I_Z_LISTY_ZNAJDZ_W_TABELI, JK_Form_Mapowanie_Module.JK_Form_Mapowanie_Format_Inne.Wyją, "Ustalenie mapowania form płatności (FPL).", _mapa_FP,
                                                                                    "mapowane FPL", _lista_FP, "FPl_Nazwa", "FPL w Optimie", JK_Form_Mapowanie_Module.JK_Form_Mapowanie_Oddaj.Mapa)
         'Zapisanie nowego mapowania w rejestrze
         If Not IsNothing(_mapowanie_FP) Then
