@@ -40,14 +40,9 @@ Module GenerujDokumenty
 
     Public Sub Zapis_Sesji()
         LOG_Zapisz_do_LOGu("Zapisuję do bazy...", "", "Ścieżka do plików LOG")
-        Try
-            JK_OPT_Sesja.Save()
-
-        Catch ex As Exception
-            ' A failed Save goes to Generuj_Dokumenty, which reports it, sets the error flag and
-            ' stops the import.
-            Throw
-        End Try
+        ' A failed Save goes to Generuj_Dokumenty, which reports it, sets the error flag and stops
+        ' the import.
+        JK_OPT_Sesja.Save()
         LOG_Zapisz_do_LOGu("Zapisano do bazy.", "", "Ścieżka do plików LOG")
     End Sub
 
